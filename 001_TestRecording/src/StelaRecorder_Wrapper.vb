@@ -122,17 +122,17 @@ Module StelaRecorder_Wrapper
     <StructLayout(LayoutKind.Sequential)> _
     Public Structure RS_LineStav
         ''' <summary>
-        ''' Each DateTime field marshals as an 8-byte OLE date, so this block of eight times takes
-        ''' 64 bytes.
+        ''' Each time is an 8-byte OLE date held as a Double (Date.FromOADate reads it), so this
+        ''' block of eight times takes 64 bytes.
         ''' </summary>
-        Public CasAktivni As DateTime
-        Public CasNeaktivni As DateTime
-        Public CasZvednuto As DateTime
-        Public CasZaveseno As DateTime
-        Public CasStartNahravani As DateTime
-        Public CasStopNahravani As DateTime
-        Public CasZvoneni As DateTime
-        Public Cas1Zvoneni As DateTime
+        Public CasAktivni As Double
+        Public CasNeaktivni As Double
+        Public CasZvednuto As Double
+        Public CasZaveseno As Double
+        Public CasStartNahravani As Double
+        Public CasStopNahravani As Double
+        Public CasZvoneni As Double
+        Public Cas1Zvoneni As Double
         Public DTMF As PropVariant
         Public SmerNahravky As Integer
         Public PocetNahravek As Integer
@@ -160,7 +160,7 @@ Module StelaRecorder_Wrapper
 
     <StructLayout(LayoutKind.Sequential)> _
     Public Structure RS_Nastaveni
-        Public TimeOfStart As DateTime                      ' 184
+        Public TimeOfStart As Double                        ' 184
         Public MainDirectory As PropVariant                 ' 192 208
         Public TypeOfRun As Integer                         ' 200 208
         Public NrLines As Integer                           ' 204 208
@@ -224,7 +224,7 @@ Module StelaRecorder_Wrapper
 
     Public Declare Function STLRec_Init Lib "StelaRecorder.DLL" ( _
         ByVal NrLines As Integer, _
-        ByVal NamePC As Object, _
+        <MarshalAs(UnmanagedType.Struct)> ByVal NamePC As Object, _
         ByVal Port As Integer) As Integer
 
     ''' <summary>
@@ -272,13 +272,13 @@ Module StelaRecorder_Wrapper
         ByRef pN As RS_Nastaveni) As Integer
 
     ''' <summary>
-    ''' DTMF is passed as Object, so the value the library receives depends on the runtime type of
-    ''' the argument.
+    ''' DTMF is passed as Object, marshalled as a VARIANT, so the value the library receives depends
+    ''' on the runtime type of the argument.
     ''' </summary>
     Public Declare Function STLRec_SetDTMF Lib "StelaRecorder.DLL" ( _
         ByVal HandleOfConnection As Integer, _
         ByVal Line As Integer, _
-        ByVal DTMF As Object) As Integer
+        <MarshalAs(UnmanagedType.Struct)> ByVal DTMF As Object) As Integer
 
     Public Declare Function STLRec_SetDirection Lib "StelaRecorder.DLL" ( _
         ByVal HandleOfConnection As Integer, _

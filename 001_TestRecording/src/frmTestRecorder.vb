@@ -113,9 +113,9 @@ Public Class frmTestRecorder
         retval = STLRec_GetLineStav(RecHandle, Line, LineStav)
         If retval = rs_error.ERREC_OK Then
             MsgBox("DTMF:" & vbTab & GetStringFromVariant(LineStav.DTMF) & vbCrLf & _
-                   "AktivniOd: " & vbTab & LineStav.CasAktivni.ToString & vbCrLf & _
-                   "StartNahravani: " & vbTab & LineStav.CasStartNahravani.ToString & vbCrLf & _
-                   "StopNahravani : " & vbTab & LineStav.CasStopNahravani.ToString & vbCrLf & _
+                   "AktivniOd: " & vbTab & Date.FromOADate(LineStav.CasAktivni).ToString & vbCrLf & _
+                   "StartNahravani: " & vbTab & Date.FromOADate(LineStav.CasStartNahravani).ToString & vbCrLf & _
+                   "StopNahravani : " & vbTab & Date.FromOADate(LineStav.CasStopNahravani).ToString & vbCrLf & _
                    "PocetNahravek: " & vbTab & LineStav.PocetNahravek.ToString & vbCrLf & _
                    "PocetNahravekDnes: " & vbTab & LineStav.PocetNahravekDnes.ToString & vbCrLf & _
                    "Unikat: " & vbTab & LineStav.Unikat.ToString & vbCrLf & _
@@ -149,7 +149,7 @@ Public Class frmTestRecorder
                    "Version Recorder: " & vbTab & ServerNastaveni.VerzeRecorderMajor.ToString & "." & ServerNastaveni.VerzeRecorderMinor.ToString & vbCrLf & _
                    "Version Interface: " & vbTab & ServerNastaveni.VerzeStelaInterfaceMajor.ToString & "." & ServerNastaveni.VerzeStelaInterfaceMinor.ToString & vbCrLf & _
                    "Version Interface: " & vbTab & ServerNastaveni.VerzeStelaWriterMajor.ToString & "." & ServerNastaveni.VerzeStelaWriterMinor.ToString & vbCrLf & _
-                   "TimeOfStart: " & vbTab & ServerNastaveni.TimeOfStart.ToString & vbCrLf)
+                   "TimeOfStart: " & vbTab & Date.FromOADate(ServerNastaveni.TimeOfStart).ToString & vbCrLf)
 
             Runtime.InteropServices.Marshal.FreeBSTR(ServerNastaveni.MainDirectory.p)
         End If
