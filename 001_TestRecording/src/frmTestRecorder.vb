@@ -20,7 +20,8 @@ Public Class frmTestRecorder
         Dim ServerName As Object
 
 
-        ' GlobalInit runs on every Init click. DeInit makes the matching GlobalDeInit call.
+        ' GlobalInit runs on every Init click. Its matching GlobalDeInit comes with DeInit, with the
+        ' next Init that replaces this connection, or at once when Init fails.
         GlobInit = STLRec_GlobalInit()
         ' A failed parse leaves 0, so an empty or non-numeric port or line count is sent as 0.
         Long.TryParse(txtServerPort.Text, MyTmpInt)
@@ -31,7 +32,13 @@ Public Class frmTestRecorder
         ' Init returns either an error code or a handle, and only a positive result counts as a
         ' handle. On failure RecHandle keeps its previous value.
         If Init > 0 Then
+            If RecHandle > 0 Then
+                STLRec_DeInit(RecHandle)
+                STLRec_GlobalDeInit()
+            End If
             RecHandle = Init
+        ElseIf GlobInit = rs_error.ERREC_OK Then
+            STLRec_GlobalDeInit()
         End If
 
     End Sub
