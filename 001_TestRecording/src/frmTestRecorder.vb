@@ -269,8 +269,8 @@ Public Class frmTestRecorder
                 Exit For
             End If
             ' The status is refreshed and messages are pumped every 100 calls, so 1000 calls give
-            ' 10 updates. DoEvents also lets queued clicks and timer ticks run here, so this
-            ' method can start again while a batch is still running.
+            ' 10 updates. DoEvents also lets queued clicks, and a tick during a clicked batch, run
+            ' here, so this method can start again while a batch is still running.
             If I Mod 100 = 0 Then
                 txtStatus.Text = "GetLineNastaveni " & I.ToString & "x working ..."
                 My.Application.DoEvents()
@@ -289,6 +289,9 @@ Public Class frmTestRecorder
         End If
     End Sub
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        ' The timer waits while its batch runs, so no tick starts a batch inside it.
+        Timer1.Stop()
         ObsluhaGetLineNastaveniKrat()
+        Timer1.Enabled = chkForever.Checked
     End Sub
 End Class
