@@ -279,7 +279,7 @@ Public Class frmTestRecorder
         txtStatus.Text = "GetLineNastaveni  " & txtKrat.Text & "x done"
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkForever.CheckedChanged
+    Private Sub chkForever_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkForever.CheckedChanged
         If chkForever.CheckState = CheckState.Checked Then
             ' Every tick runs a whole batch of txtKrat calls, not a single call.
             Timer1.Interval = 100
