@@ -16,7 +16,7 @@ Public Class frmTestRecorder
         Dim Init As rs_error
         Dim GlobInit As rs_error
         Dim NrLines As Long
-        Dim MyTmpInt As Long
+        Dim Port As Long
         Dim ServerName As Object
 
 
@@ -24,10 +24,10 @@ Public Class frmTestRecorder
         ' next Init that replaces this connection, or at once when Init fails.
         GlobInit = STLRec_GlobalInit()
         ' A failed parse leaves 0, so an empty or non-numeric port or line count is sent as 0.
-        Long.TryParse(txtServerPort.Text, MyTmpInt)
+        Long.TryParse(txtServerPort.Text, Port)
         Long.TryParse(txtNrLines.Text, NrLines)
         ServerName = txtServerName.Text
-        Init = STLRec_Init(NrLines, ServerName, MyTmpInt)
+        Init = STLRec_Init(NrLines, ServerName, Port)
         txtStatus.Text = "GlobalInit = " & GlobInit.ToString & "; Init = " & Init.ToString
         ' Init returns either an error code or a handle, and only a positive result counts as a
         ' handle. On failure RecHandle keeps its previous value.
