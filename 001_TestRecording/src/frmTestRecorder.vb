@@ -12,7 +12,6 @@ Public Class frmTestRecorder
     Dim RecHandle As Int64
 
     Private Sub btnInit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInit.Click
-        Dim DLLVersion As Long
         Dim Init As rs_error
         Dim GlobInit As rs_error
         Dim NrLines As Long
