@@ -294,9 +294,7 @@ Module StelaRecorder_Wrapper
     ''' callers must allow for a missing name.
     ''' </summary>
     Public Function GetStringFromVariant(ByVal v As PropVariant) As String
-        Dim Result As String
-        Result = Runtime.InteropServices.Marshal.PtrToStringAuto(v.p)
-        Return Result
+        Return Marshal.PtrToStringAuto(v.p)
     End Function
 
 #End Region
