@@ -1,10 +1,10 @@
 # Builds both parts, the RecMonitor example, the tests and the recorder stand-in from stubs/.
-APP = 001_TestRecording/src/bin/Debug/net48
+APP = TestRecording/bin/Debug/net48
 TESTS = tests/bin/Debug/net48
 
 build:
 	dotnet build tests/Tests.vbproj
-	dotnet build 002_RecMonitor/example/Example.vbproj
+	dotnet build Example/Example.vbproj
 	for dir in $(APP) $(TESTS); do gcc -shared -fPIC -O2 -Wall -o $$dir/libStelaRecorder.DLL.so stubs/StelaRecorder.c || exit 1; done
 
 test: build
@@ -14,6 +14,6 @@ run: build
 	cd $(APP) && $(if $(DISPLAY),,xvfb-run -a) mono TestRecording.exe
 
 example: build
-	mono 002_RecMonitor/example/bin/Debug/net48/Example.exe
+	mono Example/bin/Debug/net48/Example.exe
 
 .PHONY: build test run example
